@@ -1,0 +1,3 @@
+Public Class SubLinks
+    Property Href As String
+End Class
