@@ -5,25 +5,25 @@ Public Class clsCBEats
     Dim da As DataAccess
     Dim connString As String
 
-    Property pkid As Integer
-    Property OrderType As String
-    Property PickUpTime As Date
-    Property CollectAmount As Decimal
-    Property DeliveryCharge As Decimal
-    Property NetTip As Decimal
-    Property Taxes As Decimal
-    Property SubTotal As Decimal
-    Property Total As Decimal
-    Property PromoTotal As Decimal
-    Property PromoName As String
-    Property PaymentMethod As String
-    Property DeliveryInstructions As String
-    Property DateAdded As Date
-    Property CustomerName As String
-    Property CustomerTelephone As String
-    Property CustomerAddress As String
-    Property CustomerEmailAddress As String
-    Property ItemsJSON As ItemsJSON()
+    Public Property pkid As Integer
+    Public Property OrderType As String
+    Public Property PickUpTime As Date
+    Public Property CollectAmount As Decimal
+    Public Property DeliveryCharge As Decimal
+    Public Property NetTip As Decimal
+    Public Property Taxes As Decimal
+    Public Property SubTotal As Decimal
+    Public Property Total As Decimal
+    Public Property PromoTotal As Decimal
+    Public Property PromoName As String
+    Public Property PaymentMethod As String
+    Public Property DeliveryInstructions As String
+    Public Property DateAdded As Date
+    Public Property CustomerName As String
+    Public Property CustomerTelephone As String
+    Public Property CustomerAddress As String
+    Public Property CustomerEmailAddress As String
+    Public Property ItemsJSON As ItemsJSON()
 
     Public Sub New(ByVal myConnString As String)
         da = New DataAccess(myConnString)
