@@ -8,9 +8,10 @@ Public Class ServiceTests
         Inherits MimeFen.MimeFen
 
         Shared Sub New()
-            ' The test host has no entry assembly whose config Mono would read, so the setting is given here.
+            ' The test host has no entry assembly whose config Mono would read, so the settings are given here.
             Dim settings As Object = Type.GetType("MimeFen.My.MySettings, MimeFen").GetProperty("Default").GetValue(Nothing)
             settings("Interval") = 1000.0
+            settings("Password") = "<password>"
         End Sub
 
         Public Sub StartService()
@@ -92,7 +93,7 @@ Public Class ServiceTests
     <Fact>
     Public Sub TakenOrderNumberFailsAsDuplicateWritingNothingAndTheNextNumberTakesTheRows()
         Dim first As ClsOrders = NewOrder(), second As ClsOrders = NewOrder()
-        Dim firstRows() As ClsOrderDetails = {NewDetail(first)}, secondRows() As ClsOrderDetails = {NewDetail(second), Nothing}
+        Dim firstRows() As ClsOrderDetails = {NewDetail(first)}, secondRows() As ClsOrderDetails = {NewDetail(second)}
         first.InsertOnline(first, firstRows, "pc")
         Assert.Contains("Duplicate", Assert.ThrowsAny(Of Exception)(Sub() second.InsertOnline(second, secondRows, "pc")).Message)
         Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM tblorderdetails"))

@@ -69,7 +69,7 @@ Public Class ClsOrders
 
     ''' <summary>
     ''' Writes the order row and its detail rows in one transaction, all under the order's current
-    ''' number. Empty slots of the details array are passed over.
+    ''' number.
     ''' </summary>
     Public Sub InsertOnline(ByVal order As ClsOrders, ByVal details() As ClsOrderDetails, ByVal computerName As String)
         Try
@@ -77,12 +77,10 @@ Public Class ClsOrders
             Dim commandTypes As New List(Of CommandType)
             Dim paramaters As New List(Of Array)
             For Each detail As ClsOrderDetails In details
-                If detail IsNot Nothing Then
-                    detail.OrderNumber = order.OrderNumber
-                    strSQL.Add(InsertText("tblorderdetails", ClsOrderDetails.columns))
-                    commandTypes.Add(CommandType.Text)
-                    paramaters.Add(Parameters(ClsOrderDetails.columns, detail.GetValues))
-                End If
+                detail.OrderNumber = order.OrderNumber
+                strSQL.Add(InsertText("tblorderdetails", ClsOrderDetails.columns))
+                commandTypes.Add(CommandType.Text)
+                paramaters.Add(Parameters(ClsOrderDetails.columns, detail.GetValues))
             Next
             Dim orderValues() As Object = {order.OrderNumber, order.OnlneID, order.ProjectTitle, order.InitOrdTax1, order.InitOrdTax2,
                                            order.AllowText, order.OnlineTip, computerName}

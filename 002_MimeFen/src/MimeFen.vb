@@ -1,7 +1,7 @@
 Imports BusinessObjects
 Public Class MimeFen
-    Private myConnString As String = "Server=" & My.Settings.Server & ";Port=" & My.Settings.Port & ";Uid=root;Pwd=<password>;Database=" & My.Settings.DB & ";Convert Zero Datetime=True"
-    Private cbeConnString = "Server=" & My.Settings.CLServer & ";Port=" & My.Settings.CLPort & ";Uid=root;Pwd=<password>;Database=elronix_click2order;Convert Zero Datetime=True"
+    Private myConnString As String = "Server=" & My.Settings.Server & ";Port=" & My.Settings.Port & ";Uid=" & My.Settings.User & ";Pwd=" & My.Settings.Password & ";Database=" & My.Settings.DB & ";Convert Zero Datetime=True"
+    Private cbeConnString = "Server=" & My.Settings.CLServer & ";Port=" & My.Settings.CLPort & ";Uid=" & My.Settings.User & ";Pwd=" & My.Settings.Password & ";Database=elronix_click2order;Convert Zero Datetime=True"
     Private da As DataLayer.DataAccess
     Private Evnt As ClsEvent = New ClsEvent(myConnString)
     Private cmpName As String = System.Environment.MachineName.ToString
@@ -211,7 +211,6 @@ Public Class MimeFen
                                                           Decimal.Zero, Decimal.Zero, initOrdTax + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
                             initOrdTax += 1
                             If strItemin.inventory.Count > 0 Then
-                                ReDim Preserve OrderDetails(OrderDetails.Count - 1 + strItemin.inventory.Count - 2 + 1)
                                 For Each mod1 As OrderInventory In strItemin.inventory
                                     ' Each modifier's price is taken off the item so it is not
                                     ' counted twice. For example, a 12.00 item with modifiers of
