@@ -13,7 +13,7 @@ Public Class ClsOrders
         "PrintCount", "Taxable", "Email", "AltEmail", "Channel", "Gratuity", "SubTotal", "Reference", "Memo", "OnlineDate"}
 
     Public Property OrderNumber As Integer
-    Public Property OnlneID As Integer
+    Public Property OnlineID As Integer
     Public Property ProjectTitle As String
     Public Property InitOrdTax1 As Decimal
     Public Property InitOrdTax2 As Decimal
@@ -75,17 +75,17 @@ Public Class ClsOrders
         Try
             Dim strSQL As New List(Of String)
             Dim commandTypes As New List(Of CommandType)
-            Dim paramaters As New List(Of Array)
+            Dim detailParameters As New List(Of Array)
             For Each detail As ClsOrderDetails In details
                 detail.OrderNumber = order.OrderNumber
                 strSQL.Add(InsertText("tblorderdetails", ClsOrderDetails.columns))
                 commandTypes.Add(CommandType.Text)
-                paramaters.Add(Parameters(ClsOrderDetails.columns, detail.GetValues))
+                detailParameters.Add(Parameters(ClsOrderDetails.columns, detail.GetValues))
             Next
-            Dim orderValues() As Object = {order.OrderNumber, order.OnlneID, order.ProjectTitle, order.InitOrdTax1, order.InitOrdTax2,
+            Dim orderValues() As Object = {order.OrderNumber, order.OnlineID, order.ProjectTitle, order.InitOrdTax1, order.InitOrdTax2,
                                            order.AllowText, order.OnlineTip, computerName}
             da.PerformCommandTrans(InsertText("tblorders", columns), CommandType.Text, Parameters(columns, orderValues.Concat(order.values).ToArray),
-                                   strSQL.ToArray, commandTypes.ToArray, paramaters.ToArray)
+                                   strSQL.ToArray, commandTypes.ToArray, detailParameters.ToArray)
         Catch ex As Exception
             Throw ex
         End Try

@@ -10,22 +10,22 @@ Public Class clsWooCom
     End Sub
 
     Public Sub Import(ByVal items As String)
-        Dim inswomsg As String
+        Dim insertSql As String
         Try
 
 
-            inswomsg = "INSERT INTO redtail.tblwoocom (`Type`, `SKU`, `Name`, `Published`, `IsFeatured`, `VisibilityinCatalog`, `ShortDescription`, `Description`, `DateSalePriceStarts`, `DateSalePriceEnds`, `TaxStatus`, `TaxClass`, `InStock`, `Stock`, `LowStockAmount`, `BackOrdersAllowed`, `SoldIndividually`, `Weight`, `Length`, `Width`, `Height`, `AllowCustomerReviews`, `PurchaseNote`, `SalePrice`, `RegularPrice`, `Categories`, `Tags`, `ShippingClass`, `Images`, `DownloadLimit`, `DownloadExpiryDays`, `Parent`, `GroupedProducts`, `UpSells`, `CrossSells`, `ExternalURL`, `ButtonText`, `Position`) VALUES "
+            insertSql = "INSERT INTO redtail.tblwoocom (`Type`, `SKU`, `Name`, `Published`, `IsFeatured`, `VisibilityinCatalog`, `ShortDescription`, `Description`, `DateSalePriceStarts`, `DateSalePriceEnds`, `TaxStatus`, `TaxClass`, `InStock`, `Stock`, `LowStockAmount`, `BackOrdersAllowed`, `SoldIndividually`, `Weight`, `Length`, `Width`, `Height`, `AllowCustomerReviews`, `PurchaseNote`, `SalePrice`, `RegularPrice`, `Categories`, `Tags`, `ShippingClass`, `Images`, `DownloadLimit`, `DownloadExpiryDays`, `Parent`, `GroupedProducts`, `UpSells`, `CrossSells`, `ExternalURL`, `ButtonText`, `Position`) VALUES "
 
-            inswomsg = inswomsg + items
+            insertSql = insertSql + items
 
             Dim strSQL(0) As String
             Dim commandTypes(0) As CommandType
-            Dim paramaters(0) As Array
-            strSQL(0) = inswomsg
+            Dim parameters(0) As Array
+            strSQL(0) = insertSql
             commandTypes(0) = CommandType.Text
-            paramaters(0) = Nothing
+            parameters(0) = Nothing
 
-            da.PerformCommandTrans("usp_DeleteWooCom", CommandType.StoredProcedure, Nothing, strSQL, commandTypes, paramaters)
+            da.PerformCommandTrans("usp_DeleteWooCom", CommandType.StoredProcedure, Nothing, strSQL, commandTypes, parameters)
 
         Catch ex As Exception
             Throw ex

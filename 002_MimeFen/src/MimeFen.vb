@@ -177,7 +177,7 @@ Public Class MimeFen
                                                          "HST", "GST", "", "", "", Now, Now, "", 0, initIsTaxable, initOrdTax2, Left(TheItemin.CustomerEmailAddress, 75), "", "online",
                                                          0, TheItemin.Total - initOrdTip - initOrdSub, "", "", dtAdded)
                         Dim popupDesc As Boolean = False
-                        insertOrder.OnlneID = TheItemin.pkid
+                        insertOrder.OnlineID = TheItemin.pkid
                         insertOrder.ProjectTitle = special_instructions
                         ' The order-level tax excludes the part already charged on delivery and
                         ' extras, so it is not counted twice.
