@@ -51,7 +51,7 @@ Public Class MimeFen
             Return ex.Message
         End Try
     End Function
-    Private Sub Timer1_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles TimerMain.Elapsed
+    Private Sub TimerMain_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles TimerMain.Elapsed
         Try
             ' The timer is stopped while orders are processed so ticks cannot overlap. Both paths
             ' restart it, and the inner method rethrows, so an error still leads to a restart.
@@ -72,30 +72,30 @@ Public Class MimeFen
             crInfo = crLogic.GetSingleItem
             Dim onlinePlatform As String = crInfo.OnlineAddress
 
-            Dim testCBEats As New clsCBEats(cbeConnString)
+            Dim cbeLogic As New clsCBEats(cbeConnString)
 
             ' If the ordering database cannot be reached, an error is logged and this tick ends
             ' without touching any order.
             Try
-                Dim ma As New DataLayer.DataAccess(cbeConnString)
-                ma.TestConnection()
+                Dim cbeDa As New DataLayer.DataAccess(cbeConnString)
+                cbeDa.TestConnection()
             Catch ex As Exception
                 Dim MyEVNT As New ClsEvent(myConnString)
                 MyEVNT.Insert("RTZ", "", "Error", "Click2Pay", ex.Message, cmpName, ex.Message, 0, 0)
                 Return
             End Try
 
-            Dim orders As Data.DataTable = testCBEats.GetNewOrders.Tables(0)
+            Dim orders As Data.DataTable = cbeLogic.GetNewOrders.Tables(0)
             Dim taxLogic As New ClsTax(myConnString)
             Dim taxInfo As ClsTax
             taxInfo = taxLogic.GetTaxInfo
 
             For Each drData As DataRow In orders.Rows
                 Try
-                    Dim TheItemin = testCBEats.GetSingleItem(drData)
+                    Dim onlineOrder = cbeLogic.GetSingleItem(drData)
                     ' Orders whose online ID is already stored are skipped, so later ticks do not
                     ' import them again.
-                    If Not ordLogic.CheckOnlineID(TheItemin.pkid) Then
+                    If Not ordLogic.CheckOnlineID(onlineOrder.pkid) Then
                         Dim initSource As String = "Pick Up"
                         Dim initOrdSub As Decimal = Decimal.Zero
                         Dim initOrdTax1 As Decimal = Decimal.Zero
@@ -105,15 +105,15 @@ Public Class MimeFen
                         Dim initReadyTime As Date = Now()
                         ' A pickup time marks the order as scheduled ("Time Call"). Without one,
                         ' it is ready now. Any type other than "pickup" is treated as delivery.
-                        If TheItemin.PickUpTime <> Nothing Then
-                            initReadyTime = TheItemin.PickUpTime
-                            If TheItemin.OrderType = "pickup" Then
+                        If onlineOrder.PickUpTime <> Nothing Then
+                            initReadyTime = onlineOrder.PickUpTime
+                            If onlineOrder.OrderType = "pickup" Then
                                 initSource = "Time Call Pick Up"
                             Else
                                 initSource = "Time Call Del"
                             End If
                         Else
-                            If TheItemin.OrderType = "pickup" Then
+                            If onlineOrder.OrderType = "pickup" Then
                                 initSource = "Pickup"
                             Else
                                 initSource = "Delivery"
@@ -123,36 +123,36 @@ Public Class MimeFen
                         ' Whatever the platform collected beyond its listed delivery, tip, tax and
                         ' subtotal is treated as an extra charge. For example, 30.00 collected
                         ' minus (3.00 + 2.00 + 2.60 + 20.00) gives 2.40.
-                        Dim TPTax As Decimal = TheItemin.CollectAmount - (TheItemin.DeliveryCharge + TheItemin.NetTip + TheItemin.Taxes + TheItemin.SubTotal)
-                        initOrdSub = TheItemin.DeliveryCharge
-                        initOrdSub += TPTax
+                        Dim extraCharge As Decimal = onlineOrder.CollectAmount - (onlineOrder.DeliveryCharge + onlineOrder.NetTip + onlineOrder.Taxes + onlineOrder.SubTotal)
+                        initOrdSub = onlineOrder.DeliveryCharge
+                        initOrdSub += extraCharge
                         ' Tax is charged on the delivery charge plus that extra at the tax 1 rate
                         ' and then folded into the same amount. For example, 5.40 at a rate of
                         ' 0.13 gives 0.702, for a total of 6.102.
                         initOrdTax1 = initOrdSub * taxInfo.taxTax1Rate
                         initOrdSub += initOrdTax1
 
-                        initOrdTip = TheItemin.NetTip
+                        initOrdTip = onlineOrder.NetTip
 
-                        Dim paidOnline As Boolean = TheItemin.PaymentMethod = "online_payment"
+                        Dim paidOnline As Boolean = onlineOrder.PaymentMethod = "online_payment"
 
-                        Dim special_instructions As String = TheItemin.DeliveryInstructions
-                        Dim dtAdded As Date = TheItemin.DateAdded
-                        Dim element_citation As String = ""
+                        Dim special_instructions As String = onlineOrder.DeliveryInstructions
+                        Dim dtAdded As Date = onlineOrder.DateAdded
+                        Dim phoneDigits As String = ""
                         ' Only digits are kept, and the result is cut to 10 characters. For
                         ' example, "(555) 123-4567" becomes 5551234567.
-                        For Each element In TheItemin.CustomerTelephone
-                            If IsNumeric(element) Then
-                                element_citation = element_citation & element
+                        For Each character In onlineOrder.CustomerTelephone
+                            If IsNumeric(character) Then
+                                phoneDigits = phoneDigits & character
                             End If
                         Next
                         ' Only the first two space-separated words are used. "Ann Marie Lee" gives
                         ' the last name "Marie".
-                        Dim arry As String() = Split(TheItemin.CustomerName, " ")
-                        Dim firstname As String = If(arry.Count > 0, arry(0), "")
-                        Dim lastname As String = If(arry.Count > 1, arry(1), "")
+                        Dim nameParts As String() = Split(onlineOrder.CustomerName, " ")
+                        Dim firstname As String = If(nameParts.Count > 0, nameParts(0), "")
+                        Dim lastname As String = If(nameParts.Count > 1, nameParts(1), "")
 
-                        Dim elements As String() = Split(TheItemin.CustomerAddress, ",")
+                        Dim addressParts As String() = Split(onlineOrder.CustomerAddress, ",")
                         Dim address1 As String = ""
                         Dim city As String = ""
                         Dim state As String = ""
@@ -160,121 +160,121 @@ Public Class MimeFen
                         ' The address is used only when it splits into exactly four
                         ' comma-separated parts. Otherwise the address, city, state and zip stay
                         ' blank.
-                        If elements.Count = 4 Then
-                            address1 = elements(0)
-                            city = elements(1)
-                            state = elements(2)
-                            zipcode = elements(3)
+                        If addressParts.Count = 4 Then
+                            address1 = addressParts(0)
+                            city = addressParts(1)
+                            state = addressParts(2)
+                            zipcode = addressParts(3)
                         End If
                         Dim insertOrder As New ClsOrders(myConnString, 0, initSource, initReadyTime, 0, Left("", 45),
                                                          Left(firstname, 20), Left(lastname, 35), Left(address1, 40),
                                                          Left("", 40), Left(city, 35), Left(state, 20),
-                                                         "", Left(zipcode, 20), Left(element_citation, 10), "", 0, 0, "chewslocal", "chewslocal",
+                                                         "", Left(zipcode, 20), Left(phoneDigits, 10), "", 0, 0, "chewslocal", "chewslocal",
                                                          initOrdSub + initOrdTip, If(paidOnline, 1, 0), 0, 0, "Ordered", False, 0, 0, 0,
                                                          "", Left("", 45), Left(firstname, 20), Left(lastname, 35), Left(address1, 40),
                                                          Left("", 40), Left(city, 35), Left(state, 20), "",
                                                          Left(zipcode, 20), "",
-                                                         "HST", "GST", "", "", "", Now, Now, "", 0, initIsTaxable, initOrdTax2, Left(TheItemin.CustomerEmailAddress, 75), "", "online",
-                                                         0, TheItemin.Total - initOrdTip - initOrdSub, "", "", dtAdded)
+                                                         "HST", "GST", "", "", "", Now, Now, "", 0, initIsTaxable, initOrdTax2, Left(onlineOrder.CustomerEmailAddress, 75), "", "online",
+                                                         0, onlineOrder.Total - initOrdTip - initOrdSub, "", "", dtAdded)
                         Dim popupDesc As Boolean = False
-                        insertOrder.OnlineID = TheItemin.pkid
+                        insertOrder.OnlineID = onlineOrder.pkid
                         insertOrder.ProjectTitle = special_instructions
                         ' The order-level tax excludes the part already charged on delivery and
                         ' extras, so it is not counted twice.
-                        insertOrder.InitOrdTax1 = TheItemin.Taxes - initOrdTax1
+                        insertOrder.InitOrdTax1 = onlineOrder.Taxes - initOrdTax1
                         insertOrder.InitOrdTax2 = Decimal.Zero
                         insertOrder.AllowText = popupDesc
                         insertOrder.OnlineTip = initOrdTip
 
                         ' The array is sized to the item count and grows later for modifier and
                         ' promotion rows.
-                        Dim OrderDetails(TheItemin.ItemsJSON.Count - 1) As ClsOrderDetails 'Tell the order details how many items it needs
-                        Dim initOrdTax As Integer = 0
+                        Dim OrderDetails(onlineOrder.ItemsJSON.Count - 1) As ClsOrderDetails 'Tell the order details how many items it needs
+                        Dim detailIndex As Integer = 0
                         Dim initSequence As Integer = 1
                         Dim totalModTaxes As Decimal = 0
 
-                        For Each strItemin As ItemsJSON In TheItemin.ItemsJSON
-                            Dim priceWithMods = strItemin.price
+                        For Each item As ItemsJSON In onlineOrder.ItemsJSON
+                            Dim priceWithMods = item.price
                             Dim theTax As Decimal = 0
                             ' This remembers the item's own slot, because its modifier rows take
                             ' the following slots and the item row is rewritten after them.
-                            Dim indexInsert = initOrdTax
-                            OrderDetails(initOrdTax) = New ClsOrderDetails(myConnString, 0, 'Found the order number
+                            Dim itemIndex = detailIndex
+                            OrderDetails(detailIndex) = New ClsOrderDetails(myConnString, 0, 'Found the order number
                                                                              insertOrder.OrderNumber,
-                                                          strItemin.original_quantity, strItemin.original_quantity,
-                                                          Left(strItemin.id, 18), Left(strItemin.name, 75), "", 0, False,
+                                                          item.original_quantity, item.original_quantity,
+                                                          Left(item.id, 18), Left(item.name, 75), "", 0, False,
                                                           priceWithMods, theTax, Decimal.Zero, Decimal.Zero, False,
                                                           Decimal.Zero, Decimal.Zero, 0, False, False, 0, False,
                                                           initSequence, True, 0, 0, "", False, 0, 0, "",
-                                                          Decimal.Zero, strItemin.price, 0, 0, False, "EA", False,
-                                                          1, 1, "", priceWithMods, "", "", strItemin.original_quantity, 1, taxInfo.taxTax1Rate,
-                                                          Decimal.Zero, Decimal.Zero, initOrdTax + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
-                            initOrdTax += 1
-                            If strItemin.inventory.Count > 0 Then
-                                For Each mod1 As OrderInventory In strItemin.inventory
+                                                          Decimal.Zero, item.price, 0, 0, False, "EA", False,
+                                                          1, 1, "", priceWithMods, "", "", item.original_quantity, 1, taxInfo.taxTax1Rate,
+                                                          Decimal.Zero, Decimal.Zero, detailIndex + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
+                            detailIndex += 1
+                            If item.inventory.Count > 0 Then
+                                For Each modifier As OrderInventory In item.inventory
                                     ' Each modifier's price is taken off the item so it is not
                                     ' counted twice. For example, a 12.00 item with modifiers of
                                     ' 2.00 and 1.50 keeps 8.50, and each modifier gets its own row
                                     ' at quantity 1.
-                                    priceWithMods = priceWithMods - mod1.price
+                                    priceWithMods = priceWithMods - modifier.price
                                     Dim modTax = Decimal.Zero
-                                    If strItemin.taxable Then
+                                    If item.taxable Then
                                         ' Modifiers are taxed only when their parent item is
                                         ' taxable.
-                                        modTax = mod1.price * taxInfo.taxTax1Rate
+                                        modTax = modifier.price * taxInfo.taxTax1Rate
                                     End If
                                     totalModTaxes += modTax
                                     ReDim Preserve OrderDetails(OrderDetails.Count)
-                                    OrderDetails(initOrdTax) = New ClsOrderDetails(myConnString, 0, 'Found the order number
+                                    OrderDetails(detailIndex) = New ClsOrderDetails(myConnString, 0, 'Found the order number
                                                                                       insertOrder.OrderNumber,
                                                                    1, 1,
-                                                                   "", Left(mod1.name, 75), "", 0, False,
-                                                                   mod1.price, modTax, Decimal.Zero, Decimal.Zero, False,
+                                                                   "", Left(modifier.name, 75), "", 0, False,
+                                                                   modifier.price, modTax, Decimal.Zero, Decimal.Zero, False,
                                                                    Decimal.Zero, Decimal.Zero, 0, False, False, 0, False,
                                                                    initSequence, True, 0, 0, "", False, 0, 0, "",
-                                                                   Decimal.Zero, mod1.price, 0, 0, False, "EA", False,
-                                                                   1, 1, "", mod1.price, "", "", 1, 1, taxInfo.taxTax1Rate,
-                                                                   Decimal.Zero, Decimal.Zero, initOrdTax + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
-                                    initOrdTax += 1
+                                                                   Decimal.Zero, modifier.price, 0, 0, False, "EA", False,
+                                                                   1, 1, "", modifier.price, "", "", 1, 1, taxInfo.taxTax1Rate,
+                                                                   Decimal.Zero, Decimal.Zero, detailIndex + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
+                                    detailIndex += 1
                                 Next
                             End If
                             ' The item's tax is taken on its net line total, before the division
                             ' to a unit price below.
-                            If strItemin.taxable Then
+                            If item.taxable Then
                                 theTax = Decimal.Multiply(priceWithMods, taxInfo.taxTax1Rate)
                             End If
                             totalModTaxes += theTax
                             ' This turns the net line total into a unit price. For example, 8.50
                             ' for quantity 2 gives 4.25. The quantity must not be zero.
-                            priceWithMods = priceWithMods / strItemin.original_quantity
-                            OrderDetails(indexInsert).odPrice = priceWithMods
-                            OrderDetails(indexInsert).odListPrice = priceWithMods
-                            OrderDetails(indexInsert).odOrigPrice = priceWithMods
-                            OrderDetails(indexInsert).odTax1Charge = theTax
+                            priceWithMods = priceWithMods / item.original_quantity
+                            OrderDetails(itemIndex).odPrice = priceWithMods
+                            OrderDetails(itemIndex).odListPrice = priceWithMods
+                            OrderDetails(itemIndex).odOrigPrice = priceWithMods
+                            OrderDetails(itemIndex).odTax1Charge = theTax
                             initSequence += 1
                         Next
                         ' A promotion becomes its own negative line, with a matching negative tax.
                         ' For example, a 5.00 promotion at 0.13 gives -5.00 and -0.65.
-                        If Not TheItemin.PromoTotal = 0 Then
+                        If Not onlineOrder.PromoTotal = 0 Then
                             ReDim Preserve OrderDetails(OrderDetails.Count)
-                            Dim theTax As Decimal = TheItemin.PromoTotal * taxInfo.taxTax1Rate * Decimal.MinusOne
-                            OrderDetails(initOrdTax) = New ClsOrderDetails(myConnString, 0, 'Found the order number
+                            Dim theTax As Decimal = onlineOrder.PromoTotal * taxInfo.taxTax1Rate * Decimal.MinusOne
+                            OrderDetails(detailIndex) = New ClsOrderDetails(myConnString, 0, 'Found the order number
                                                                                   insertOrder.OrderNumber,
                                                                1, 1,
-                                                               "", String.Format("Promo Code: {0}", TheItemin.PromoName), "", 0, False,
-                                                               TheItemin.PromoTotal * Decimal.MinusOne, theTax, Decimal.Zero, Decimal.Zero, False,
+                                                               "", String.Format("Promo Code: {0}", onlineOrder.PromoName), "", 0, False,
+                                                               onlineOrder.PromoTotal * Decimal.MinusOne, theTax, Decimal.Zero, Decimal.Zero, False,
                                                                Decimal.Zero, Decimal.Zero, 0, False, False, 0, False,
                                                                initSequence, True, 0, 0, "", False, 0, 0, "",
-                                                               Decimal.Zero, TheItemin.PromoTotal * Decimal.MinusOne, 0, 0, False, "EA", False,
-                                                               1, 1, "", TheItemin.PromoTotal * Decimal.MinusOne, "", "", 1, 1, taxInfo.taxTax1Rate,
-                                                               Decimal.Zero, Decimal.Zero, initOrdTax + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
+                                                               Decimal.Zero, onlineOrder.PromoTotal * Decimal.MinusOne, 0, 0, False, "EA", False,
+                                                               1, 1, "", onlineOrder.PromoTotal * Decimal.MinusOne, "", "", 1, 1, taxInfo.taxTax1Rate,
+                                                               Decimal.Zero, Decimal.Zero, detailIndex + 1, 0, 0, Now, Now, "", insertOrder.OrderNumber, "", "", False, "")
                             totalModTaxes += theTax
                         End If
                         ' Any rounding difference between the platform's tax and the tax worked
                         ' out here goes onto the first row, so the rows add up to the platform's
                         ' figure. That row must exist.
-                        If Not TheItemin.Taxes = totalModTaxes + initOrdTax1 Then
-                            Dim dif As Decimal = TheItemin.Taxes - (totalModTaxes + initOrdTax1)
+                        If Not onlineOrder.Taxes = totalModTaxes + initOrdTax1 Then
+                            Dim dif As Decimal = onlineOrder.Taxes - (totalModTaxes + initOrdTax1)
                             OrderDetails(0).odTax1Charge += dif
                         End If
 
@@ -300,7 +300,7 @@ Public Class MimeFen
                     ' the loop moves on to the next order.
                     Dim MyEVNT As New ClsEvent(myConnString, "RTS", "RTS", "Error", "Click2Pay", "Error Retrieving ChewsLocal Order No " & drData("pkid").ToString & " Contact Support", cmpName, ex.Message)
                     MyEVNT.InsertFlag(drData("pkid").ToString)
-                    testCBEats.RejectOrder(drData("pkid").ToString)
+                    cbeLogic.RejectOrder(drData("pkid").ToString)
                 End Try
             Next
             ' The check event is logged after every pass, even when some orders were rejected.
