@@ -93,8 +93,7 @@ Public Class ClsTax
             Dim clsT As New ClsTax(connString)
             Dim NullHelper As New ClsNullRowHelper
             ds = GetDataSet()
-            Dim dt As New DataTable
-            dt = ds.Tables(0)
+            Dim dt As DataTable = ds.Tables(0)
             For Each dr As DataRow In dt.Rows
                 clsT.taxTax1Name = dr("Tax1Name").ToString
                 clsT.taxTax2Name = dr("Tax2Name").ToString

@@ -4,7 +4,7 @@ Public Class MimeFen
     Private cbeConnString = "Server=" & My.Settings.CLServer & ";Port=" & My.Settings.CLPort & ";Uid=" & My.Settings.User & ";Pwd=" & My.Settings.Password & ";Database=elronix_click2order;Convert Zero Datetime=True"
     Private da As DataLayer.DataAccess
     Private Evnt As ClsEvent = New ClsEvent(myConnString)
-    Private cmpName As String = System.Environment.MachineName.ToString
+    Private cmpName As String = System.Environment.MachineName
     Protected Overrides Sub OnStart(ByVal args() As String)
         InitializeLoad(False)
     End Sub
@@ -136,8 +136,6 @@ Public Class MimeFen
 
                         Dim paidOnline As Boolean = onlineOrder.PaymentMethod = "online_payment"
 
-                        Dim special_instructions As String = onlineOrder.DeliveryInstructions
-                        Dim dtAdded As Date = onlineOrder.DateAdded
                         Dim phoneDigits As String = ""
                         ' Only digits are kept, and the result is cut to 10 characters. For
                         ' example, "(555) 123-4567" becomes 5551234567.
@@ -175,15 +173,14 @@ Public Class MimeFen
                                                          Left("", 40), Left(city, 35), Left(state, 20), "",
                                                          Left(zipcode, 20), "",
                                                          "HST", "GST", "", "", "", Now, Now, "", 0, initIsTaxable, initOrdTax2, Left(onlineOrder.CustomerEmailAddress, 75), "", "online",
-                                                         0, onlineOrder.Total - initOrdTip - initOrdSub, "", "", dtAdded)
-                        Dim popupDesc As Boolean = False
+                                                         0, onlineOrder.Total - initOrdTip - initOrdSub, "", "", onlineOrder.DateAdded)
                         insertOrder.OnlineID = onlineOrder.pkid
-                        insertOrder.ProjectTitle = special_instructions
+                        insertOrder.ProjectTitle = onlineOrder.DeliveryInstructions
                         ' The order-level tax excludes the part already charged on delivery and
                         ' extras, so it is not counted twice.
                         insertOrder.InitOrdTax1 = onlineOrder.Taxes - initOrdTax1
                         insertOrder.InitOrdTax2 = Decimal.Zero
-                        insertOrder.AllowText = popupDesc
+                        insertOrder.AllowText = False
                         insertOrder.OnlineTip = initOrdTip
 
                         ' The array is sized to the item count and grows later for modifier and
